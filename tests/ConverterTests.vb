@@ -4,7 +4,8 @@ Public Class ConverterTests
     Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
   End Function
 
-  ' Draws a 16x16 picture as the cache file a.0 in a fresh folder.
+  ' Draws a 16x16 picture as the cache file a.0 in a fresh folder; at 16x16 a BMP's size
+  ' ends in byte 36, the header that Converter takes for a BMP.
   Private Shared Function DrawCacheFile(format As ImageFormat) As FileInfo
     Dim cacheFile As New FileInfo(Path.Combine(NewDir().FullName, "a.0"))
     Using bmp As New Bitmap(16, 16)
