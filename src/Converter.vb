@@ -15,7 +15,7 @@ Public Class Converter
       Using fs As FileStream = New FileStream(cacheFile.FullName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 8)
         ' A file shorter than 36 bytes leaves the rest of the buffer zero, and only the first
         ' three bytes are used below.
-        fs.[Read](pa, 0, 36)
+        fs.Read(pa, 0, 36)
         fs.Flush()
 
         ' Six hex characters are the first three bytes, e.g. bytes 71, 73, 70 give "474946".
