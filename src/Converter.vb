@@ -10,16 +10,16 @@ Imports System.Drawing.Imaging
 ''' </summary>
 Public Class Converter
   Public Shared Sub ConvertCacheFileTotexture(cacheFile As FileInfo, outputDir As DirectoryInfo)
-    Dim pa As Byte() = New Byte(36) {}
+    Dim headBytes As Byte() = New Byte(36) {}
     Try
       Using fs As FileStream = New FileStream(cacheFile.FullName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 8)
         ' A file shorter than 36 bytes leaves the rest of the buffer zero, and only the first
         ' three bytes are used below.
-        fs.Read(pa, 0, 36)
+        fs.Read(headBytes, 0, 36)
         fs.Flush()
 
         ' Six hex characters are the first three bytes, e.g. bytes 71, 73, 70 give "474946".
-        Dim fileHead As String = Byte2Hex(pa).Substring(0, 6)
+        Dim fileHead As String = Byte2Hex(headBytes).Substring(0, 6)
         Dim fileSuffix As String = Nothing
         Dim imgFormat As ImageFormat = Nothing
 
