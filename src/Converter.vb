@@ -58,7 +58,7 @@ Public Class Converter
 
       End Using
     Catch e As Exception
-      Console.WriteLine(e.Message.ToString())
+      Console.WriteLine(e.Message)
       ' Waits until a console line is entered.
       Console.ReadLine()
     End Try
